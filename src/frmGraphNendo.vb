@@ -29,7 +29,7 @@ Public Class frmGraphNendo
         mobj部門マスタ.ReadXml()
 
         '年コンボにデータソースをセット
-        cboYY.DataSource = mobj実績データ.get_TsukiList("", "")
+        cboYY.DataSource = mobj実績データ.NenList("")
         lblNendo.Text = ""
         lblFromTo.Text = ""
 
@@ -97,7 +97,7 @@ Public Class frmGraphNendo
             lblNendo.Text = ""
         Else
             '月コンボにデータソースをセット
-            cboMM.DataSource = mobj実績データ.get_TsukiList(cboYY.SelectedValue.ToString, "")
+            cboMM.DataSource = mobj実績データ.TsukiList(cboYY.SelectedValue.ToString, "")
         End If
     End Sub
 
@@ -752,6 +752,94 @@ Public Class frmGraphNendo
                          New SolidBrush(Color.Black), _
                          sngW1 + sngW / 2 - sngSX / 2, mfsngGetY(prect, pdblMaxYP, pdblMaxYM, 0) + sngSY / 2)
 
+        Next
+    End Sub
+
+    '科目の凡例（表示色と科目名称）を用紙の右端に描画し、その幅を返す
+    Private Function mfsngDrawSample(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal g As System.Drawing.Graphics) As Single
+        Dim fnt As Font = New Font("MS UI Gothic", 9)
+        Dim sngColorX As Single = gfGetRectTextX(g, "売上高", fnt, New StringFormat(StringFormatFlags.NoWrap))
+        Dim sngSY As Single = gfGetRectTextY(g, "売上高", fnt, New StringFormat(StringFormatFlags.NoWrap))
+        Dim sngTextW As Single = 0
+        Dim intIdx As Integer
+
+        '※ intIdx = 1  ⇒  売上高以降のコスト項目（売上高情報は除く）
+        For intIdx = 1 To mobj科目マスタ.Rows.Count - 1
+            sngTextW = Math.Max(sngTextW, gfGetRectTextX(g, mobj科目マスタ.Rows(intIdx).Item("科目名称").ToString, fnt, New StringFormat(StringFormatFlags.NoWrap)))
+        Next
+        Dim sngWidth As Single = sngColorX * 1.5 + sngTextW
+        Dim sngLeft As Single = e.MarginBounds.Right - sngWidth
+
+        For intIdx = 1 To mobj科目マスタ.Rows.Count - 1
+            Dim sngTop As Single = e.MarginBounds.Top + sngSY * 2.5 * intIdx
+            Dim sngH As Single = sngSY * 1.5
+            g.FillRectangle(New SolidBrush(Color.FromArgb(mobj科目マスタ.Rows(intIdx).Item("表示色"))), sngLeft, sngTop, sngColorX, sngH)
+            g.DrawRectangle(New Pen(Color.Black, 0.5), sngLeft, sngTop, sngColorX, sngH)
+            g.DrawString(mobj科目マスタ.Rows(intIdx).Item("科目名称").ToString, fnt, Brushes.Black, sngLeft + sngColorX * 1.5, sngTop + sngSY * 0.25)
+        Next
+
+        Return sngWidth
+    End Function
+
+    '今期・前期 月別：目標（列0）と各月（列1～12）の棒を、msubDrawAxisKakutukiの14区画に描画
+    Private Sub msubDrawDataKakutuki(ByVal g As System.Drawing.Graphics, _
+                                     ByVal obj年度別実績 As cls年度別実績, _
+                                     ByVal prect As System.Drawing.Rectangle, _
+                                     ByVal pdblMaxYP As Double, _
+                                     ByVal pdblMaxYM As Double)
+        Dim sngW As Single = prect.Width / 14
+        For intIdx As Integer = 0 To 12
+            Dim sngW1 As Single
+            If intIdx = 0 Then
+                sngW1 = prect.Left
+            Else
+                sngW1 = prect.Left + (intIdx + 1) * sngW
+            End If
+            msubDrawBar(g, sngW1, sngW, obj年度別実績(intIdx), obj年度別実績.DataForGraph(intIdx, "+"), obj年度別実績.DataForGraph(intIdx, "-"), prect, pdblMaxYP, pdblMaxYM)
+        Next
+    End Sub
+
+    '当月・期累計：目標（列0）・実績（列1）・前年（列2）の棒を、msubDrawAxisZennenHikakuの見出しの位置に描画
+    Private Sub msubDrawDataZennenHikaku(ByVal g As System.Drawing.Graphics, _
+                                         ByVal obj比較実績 As cls比較実績, _
+                                         ByVal prect As System.Drawing.Rectangle, _
+                                         ByVal pdblMaxYP As Double, _
+                                         ByVal pdblMaxYM As Double)
+        Dim sngW As Single = prect.Width / 6
+        For intIdx As Integer = 0 To 2
+            Dim sngW1 As Single = prect.Left + sngW / 2 + (2 * sngW * intIdx)
+            msubDrawBar(g, sngW1, sngW, obj比較実績(intIdx), obj比較実績.DataForGraph(intIdx, "+"), obj比較実績.DataForGraph(intIdx, "-"), prect, pdblMaxYP, pdblMaxYM)
+        Next
+    End Sub
+
+    '売上高に対する各科目の割合を、0%から上（プラス項目）と下（マイナス項目）へ積み上げて描画
+    Private Sub msubDrawBar(ByVal g As System.Drawing.Graphics, _
+                            ByVal psngLeft As Single, ByVal psngWidth As Single, _
+                            ByVal pintUriage As Integer, _
+                            ByVal ptblPlus As DataTable, ByVal ptblMinus As DataTable, _
+                            ByVal prect As System.Drawing.Rectangle, _
+                            ByVal pdblMaxYP As Double, _
+                            ByVal pdblMaxYM As Double)
+        '売上高の無い列は描画しない
+        If pintUriage <= 0 Then
+            Exit Sub
+        End If
+        For Each tbl As DataTable In New DataTable() {ptblPlus, ptblMinus}
+            Dim intSum As Integer = 0
+            For Each row As DataRow In tbl.Rows
+                Dim intSumT As Integer = intSum + CInt(row.Item("金額"))
+                Dim sngY1 As Single, sngY2 As Single
+                If tbl Is ptblPlus Then
+                    sngY1 = mfsngGetY(prect, pdblMaxYP, pdblMaxYM, intSumT * 100 / pintUriage)
+                    sngY2 = mfsngGetY(prect, pdblMaxYP, pdblMaxYM, intSum * 100 / pintUriage)
+                Else
+                    sngY1 = mfsngGetY(prect, pdblMaxYP, pdblMaxYM, -intSum * 100 / pintUriage)
+                    sngY2 = mfsngGetY(prect, pdblMaxYP, pdblMaxYM, -intSumT * 100 / pintUriage)
+                End If
+                g.FillRectangle(New SolidBrush(Color.FromArgb(row.Item("表示色"))), psngLeft, sngY1, psngWidth, sngY2 - sngY1)
+                g.DrawRectangle(New Pen(Color.Black, 0.5), psngLeft, sngY1, psngWidth, sngY2 - sngY1)
+                intSum = intSumT
+            Next
         Next
     End Sub
 

@@ -87,7 +87,7 @@ Public Class frmGraphTsukibetsu
         End If
 
         '対象年月コンボの設定
-        cboYY.DataSource = mobj実績データ("")
+        cboYY.DataSource = mobj実績データ.NenList("")
 
         '科目マスタへデータが無い場合は、仮の初期データを設定
         mobj科目マスタ.ReadXml()
@@ -216,6 +216,75 @@ Public Class frmGraphTsukibetsu
 #End Region
 
 #Region " クラスメソッド(privete) "
+
+    '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
+    ' メソッド  : msubMakeGraph
+    ' 機能      : グラフ作成（目盛・描画領域の算出、タイトル・座標軸・凡例・グラフ棒描画）
+    ' 返り値    : 無し
+    '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
+    Private Sub msubMakeGraph(ByVal pGraphics As Graphics, _
+                              ByVal pintWidth As Integer, ByVal pintHeight As Integer, _
+                              ByVal pintOffsetX As Integer, ByVal pintOffsetY As Integer, _
+                              ByVal pblnPrint As Boolean)
+        Dim obj月別実績 As cls月別実績
+        Dim fontLabel As New Font("MS UI Gothic", 7)
+        Dim fontJikan As New Font("MS UI Gothic", 9)
+        Dim fontTitle As New Font("MS UI Gothic", 11, FontStyle.Bold)
+        Dim fltLabelX As Single, fltLabelY As Single, fltNameY As Single
+        Dim fltTitleW As Single, fltSampleW As Single
+        Dim strText As String
+        Dim i As Integer
+
+        '画面表示の場合は白地に描画する
+        If pblnPrint = False Then
+            pGraphics.Clear(Color.White)
+        End If
+
+        obj月別実績 = New cls月別実績(cboYY.SelectedValue.ToString, cboMM.SelectedValue.ToString)
+
+        '目盛間隔（部門別収益性年間推移グラフと同じ基準）
+        Dim dblMaxRight As Double = obj月別実績.MaxPlusY
+        Dim dblMaxMinus As Double = obj月別実績.MaxMinusY
+        Dim dblMax As Double = dblMaxRight + dblMaxMinus
+        Dim dblDy As Double
+        Select Case True
+            Case dblMax <= 120
+                dblDy = 20
+            Case dblMax <= 150
+                dblDy = 25
+            Case dblMax <= 400
+                dblDy = 50
+            Case Else
+                dblDy = 100
+        End Select
+        Dim intNP As Integer = Ceiling(dblMaxRight / dblDy)
+        Dim intNM As Integer = Ceiling(dblMaxMinus / dblDy)
+        mdblMaxYP = intNP * dblDy
+        mdblMaxYM = intNM * dblDy
+
+        '描画領域：左は目盛、上は単位と部門名、右はタイトルと凡例の分をあける
+        fltLabelX = gfGetRectTextX(pGraphics, "10000", fontLabel, New StringFormat(StringFormatFlags.NoWrap))
+        fltLabelY = gfGetRectTextY(pGraphics, "10000", fontLabel, New StringFormat(StringFormatFlags.NoWrap))
+        fltNameY = gfGetRectTextY(pGraphics, "売上高", fontJikan, New StringFormat(StringFormatFlags.NoWrap))
+        strText = Me.cboYY.SelectedValue.ToString & "年" & Me.cboMM.SelectedValue.ToString & "月度 事業部別収益性分析"
+        fltTitleW = gfGetRectTextX(pGraphics, strText, fontTitle, New StringFormat(StringFormatFlags.NoWrap)) _
+                  + gfGetRectTextY(pGraphics, strText, fontTitle, New StringFormat(StringFormatFlags.NoWrap))
+        fltSampleW = 0
+        For i = 1 To mobj科目マスタ.Rows.Count - 1
+            strText = mobj科目マスタ.Rows(i).Item("科目名称").ToString
+            fltSampleW = Max(fltSampleW, gfGetRectTextX(pGraphics, strText, fontJikan, New StringFormat(StringFormatFlags.NoWrap)))
+        Next
+        fltSampleW = fltSampleW + gfGetRectTextX(pGraphics, "売上高", fontJikan, New StringFormat(StringFormatFlags.NoWrap)) * 2 + fltNameY
+
+        mrect = New Rectangle(pintOffsetX + fltLabelX + 10, pintOffsetY + fltLabelY * 2 + fltNameY * 2, 0, 0)
+        mrect.Width = pintOffsetX + pintWidth - Max(fltTitleW, fltSampleW) - mrect.Left
+        mrect.Height = pintOffsetY + pintHeight - fltLabelY * 2 - mrect.Top
+
+        msubDrawTitle(pGraphics, pintWidth, pintHeight, pintOffsetX, pintOffsetY)
+        msubDrawAxis(pGraphics, intNP, intNM, dblDy, pintOffsetX, pintOffsetY)
+        msubDrawSample(pGraphics)
+        msubDrawData(pGraphics, obj月別実績)
+    End Sub
 
     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
     ' メソッド  : msubDrawTitle
