@@ -67,18 +67,27 @@ Public Class frmGraphNendo
             ' Item 0 of the preview toolbar is the print button, shown only for a valid licence so
             ' trial users cannot print from the preview. This depends on the dialog's internal
             ' toolbar name "toolStrip1" and the order of its items.
-            CType(.Controls("toolStrip1"), ToolStrip).Items(0).Visible = gclsLicense.LicenseIsValid          '印刷     
-            CType(.Controls("toolStrip1"), ToolStrip).Items(1).Visible = True
-            CType(.Controls("toolStrip1"), ToolStrip).Items(2).Visible = True
-            CType(.Controls("toolStrip1"), ToolStrip).Items(3).Visible = False
-            CType(.Controls("toolStrip1"), ToolStrip).Items(4).Visible = False
-            CType(.Controls("toolStrip1"), ToolStrip).Items(5).Visible = False
-            CType(.Controls("toolStrip1"), ToolStrip).Items(6).Visible = False
-            CType(.Controls("toolStrip1"), ToolStrip).Items(7).Visible = False
-            CType(.Controls("toolStrip1"), ToolStrip).Items(8).Visible = False
-            CType(.Controls("toolStrip1"), ToolStrip).Items(9).Visible = True
-            CType(.Controls("toolStrip1"), ToolStrip).Items(10).Visible = True
-            CType(.Controls("toolStrip1"), ToolStrip).Items(11).Visible = True
+            ' Mono's PrintPreviewDialog has no "toolStrip1": its ToolBar (Controls(0)) holds the same
+            ' first nine buttons (印刷, ズーム, -, 1 to 6 pages, -); 3 to 8 are hidden as above.
+            If .Controls("toolStrip1") Is Nothing Then
+                For intBtn As Integer = 3 To 8
+                    CType(.Controls(0), ToolBar).Buttons(intBtn).Visible = False
+                Next
+                CType(.Controls(0), ToolBar).Buttons(0).Visible = gclsLicense.LicenseIsValid          '印刷
+            Else
+                CType(.Controls("toolStrip1"), ToolStrip).Items(0).Visible = gclsLicense.LicenseIsValid          '印刷     
+                CType(.Controls("toolStrip1"), ToolStrip).Items(1).Visible = True
+                CType(.Controls("toolStrip1"), ToolStrip).Items(2).Visible = True
+                CType(.Controls("toolStrip1"), ToolStrip).Items(3).Visible = False
+                CType(.Controls("toolStrip1"), ToolStrip).Items(4).Visible = False
+                CType(.Controls("toolStrip1"), ToolStrip).Items(5).Visible = False
+                CType(.Controls("toolStrip1"), ToolStrip).Items(6).Visible = False
+                CType(.Controls("toolStrip1"), ToolStrip).Items(7).Visible = False
+                CType(.Controls("toolStrip1"), ToolStrip).Items(8).Visible = False
+                CType(.Controls("toolStrip1"), ToolStrip).Items(9).Visible = True
+                CType(.Controls("toolStrip1"), ToolStrip).Items(10).Visible = True
+                CType(.Controls("toolStrip1"), ToolStrip).Items(11).Visible = True
+            End If
 
         End With
 
@@ -207,6 +216,14 @@ Public Class frmGraphNendo
             Me.storedPageSettings.Margins.Left = 50
 
             Me.PrintDocument1.DefaultPageSettings = Me.storedPageSettings
+            ' Mono's preview draws every page on an upright sheet of the paper size whatever
+            ' Landscape says, so there the preview gets a copy with the paper turned instead.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                Dim objPage As Printing.PageSettings = Me.storedPageSettings.Clone()
+                objPage.PaperSize = New Printing.PaperSize(objPage.PaperSize.PaperName, objPage.PaperSize.Height, objPage.PaperSize.Width)
+                objPage.Landscape = False
+                Me.PrintDocument1.DefaultPageSettings = objPage
+            End If
             Try
                 ' Opens the preview on the first page every time.
                 Me.PrintPreviewDialog1.PrintPreviewControl.StartPage = 0

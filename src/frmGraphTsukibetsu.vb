@@ -112,18 +112,26 @@ Public Class frmGraphTsukibetsu
             ' These rows depend on the internal layout of PrintPreviewDialog: a child named
             ' "toolStrip1" and this item order. If that control is not found, CType yields Nothing
             ' and the next access throws.
-            CType(.Controls("toolStrip1"), ToolStrip).Items(0).Visible = True    '印刷ボタン
-            CType(.Controls("toolStrip1"), ToolStrip).Items(1).Visible = True    '次のページ
-            CType(.Controls("toolStrip1"), ToolStrip).Items(2).Visible = True    '前のページ
-            CType(.Controls("toolStrip1"), ToolStrip).Items(3).Visible = False   'ページレイアウト
-            CType(.Controls("toolStrip1"), ToolStrip).Items(4).Visible = False   'ズーム
-            CType(.Controls("toolStrip1"), ToolStrip).Items(5).Visible = False
-            CType(.Controls("toolStrip1"), ToolStrip).Items(6).Visible = False   'ズームイン
-            CType(.Controls("toolStrip1"), ToolStrip).Items(7).Visible = False   'ズームアウト
-            CType(.Controls("toolStrip1"), ToolStrip).Items(8).Visible = False   'ズームスライダーバー
-            CType(.Controls("toolStrip1"), ToolStrip).Items(9).Visible = True    '横ページ表示
-            CType(.Controls("toolStrip1"), ToolStrip).Items(10).Visible = True   '縦ページ表示
-            CType(.Controls("toolStrip1"), ToolStrip).Items(11).Visible = True   '閉じるボタン
+            ' Mono's PrintPreviewDialog has no "toolStrip1": its ToolBar (Controls(0)) holds the same
+            ' first nine buttons (印刷, ズーム, -, 1 to 6 pages, -); 3 to 8 are hidden as above.
+            If .Controls("toolStrip1") Is Nothing Then
+                For intBtn As Integer = 3 To 8
+                    CType(.Controls(0), ToolBar).Buttons(intBtn).Visible = False
+                Next
+            Else
+                CType(.Controls("toolStrip1"), ToolStrip).Items(0).Visible = True    '印刷ボタン
+                CType(.Controls("toolStrip1"), ToolStrip).Items(1).Visible = True    '次のページ
+                CType(.Controls("toolStrip1"), ToolStrip).Items(2).Visible = True    '前のページ
+                CType(.Controls("toolStrip1"), ToolStrip).Items(3).Visible = False   'ページレイアウト
+                CType(.Controls("toolStrip1"), ToolStrip).Items(4).Visible = False   'ズーム
+                CType(.Controls("toolStrip1"), ToolStrip).Items(5).Visible = False
+                CType(.Controls("toolStrip1"), ToolStrip).Items(6).Visible = False   'ズームイン
+                CType(.Controls("toolStrip1"), ToolStrip).Items(7).Visible = False   'ズームアウト
+                CType(.Controls("toolStrip1"), ToolStrip).Items(8).Visible = False   'ズームスライダーバー
+                CType(.Controls("toolStrip1"), ToolStrip).Items(9).Visible = True    '横ページ表示
+                CType(.Controls("toolStrip1"), ToolStrip).Items(10).Visible = True   '縦ページ表示
+                CType(.Controls("toolStrip1"), ToolStrip).Items(11).Visible = True   '閉じるボタン
+            End If
         End With
         Me.PrintPreviewDialog1.Icon = Me.Icon
     End Sub
