@@ -25,8 +25,7 @@ Public Class frmGraphTsukibetsu
     Private mdblMaxYP As Double = 0
     Private mdblMaxYM As Double = 0
     ''' <summary>
-    ''' Holds the last graph as a BMP so picArea_Paint can redraw it. A MemoryStream over a fixed
-    ''' array cannot grow, so the saved image must fit in these 3,000,001 bytes, or Save throws.
+    ''' Holds the last graph as a BMP so picArea_Paint can redraw it.
     ''' </summary>
     Private mbytBuffer(0 To 3000000) As Byte
     Private storedPageSettings As New System.Drawing.Printing.PageSettings
@@ -180,8 +179,9 @@ Public Class frmGraphTsukibetsu
 
             ' The graph drawn through CreateGraphics is lost on the next repaint. Saving it here
             ' lets picArea_Paint restore it without rebuilding the chart.
-            ms = New System.IO.MemoryStream(mbytBuffer)
+            ms = New System.IO.MemoryStream()
             gBitmap.Save(ms, System.Drawing.Imaging.ImageFormat.Bmp)
+            mbytBuffer = ms.ToArray()
             gBitmap.Dispose()
             ms.Dispose()
             btnPrint.Enabled = True
