@@ -108,6 +108,9 @@ Public Class frmMastKamoku
                 End If
             End With
         Next
+        ' Mono begins an edit on cell (0,0) while the blank rows are added: the edit then shows the
+        ' values just written, instead of committing its empty text when the current cell moves.
+        gdv.RefreshEdit()
         ' 行ヘッダーの幅設定
         gdv.RowHeadersWidth = 25
         ' 列幅設定
@@ -301,14 +304,14 @@ Public Class frmMastKamoku
                 '-----------------------------------------
                 If 科目名 = "" Then
                     ' コード入力されている場合、科目名入力必須チェック
-                    MessageBox.Show("部門名は必ず入力してください。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show("科目名は必ず入力してください。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     gdv.CurrentCell = gdv.Rows(i).Cells(CM_col科目名)
                     Return False
                 End If
                 '-----------------------------------------
                 If 科目名.Length > 8 Then
                     ' 科目名の長さチェック
-                    MessageBox.Show("部門名は８文字以内で入力してください。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    MessageBox.Show("科目名は８文字以内で入力してください。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     gdv.CurrentCell = gdv.Rows(i).Cells(CM_col科目名)
                     Return False
                 End If
