@@ -119,7 +119,7 @@ Public Class DataGridViewEx
                 mblnIgnoreFlag = True
                 msubMoveNextCell("TAB", Me.CurrentCell.RowIndex, Me.CurrentCell.ColumnIndex)
                 ProcessDialogKey = False
-            Case (keyData And Keys.Tab) = System.Windows.Forms.Keys.Tab _
+            Case (keyData And Keys.KeyCode) = System.Windows.Forms.Keys.Tab _
                     And (keyData And Keys.Shift) = System.Windows.Forms.Keys.Shift
                 mblnIgnoreFlag = True
                 msubMoveNextCell("SHIFT+TAB", Me.CurrentCell.RowIndex, Me.CurrentCell.ColumnIndex)
