@@ -5,6 +5,7 @@ Public Class StartTests
     Public Sub StartsAsMdiParentWithItsMenusAndRunsAsTrialWithoutAValidLicence()
         Dim frm As frmMain = StartProgram()
         Assert.True(frm.IsMdiContainer)
+        Assert.Equal("収益性分析システム", frm.Text)
         Assert.Equal({"ファイル(&F)", "マスタ登録", "予実績登録", "グラフ作成"},
                      frm.MenuStrip.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToArray())
         Assert.False(gclsLicense.LicenseIsValid)
