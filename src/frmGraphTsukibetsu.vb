@@ -288,10 +288,11 @@ Public Class frmGraphTsukibetsu
         mrect.Width = pintOffsetX + pintWidth - Max(fltTitleW, fltSampleW) - mrect.Left
         mrect.Height = pintOffsetY + pintHeight - fltLabelY * 2 - mrect.Top
 
+        '目盛は棒に隠れないよう、棒の後に描画する
         msubDrawTitle(pGraphics, pintWidth, pintHeight, pintOffsetX, pintOffsetY)
+        msubDrawData(pGraphics, obj月別実績)
         msubDrawAxis(pGraphics, intNP, intNM, dblDy, pintOffsetX, pintOffsetY)
         msubDrawSample(pGraphics)
-        msubDrawData(pGraphics, obj月別実績)
     End Sub
 
     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
