@@ -27,7 +27,7 @@ Public Class frmGraphTsukibetsu
     ''' <summary>
     ''' Holds the last graph as a BMP so picArea_Paint can redraw it.
     ''' </summary>
-    Private mbytBuffer(0 To 3000000) As Byte
+    Private mbytBuffer() As Byte
     Private storedPageSettings As New System.Drawing.Printing.PageSettings
     Private storedPrinterSettings As New System.Drawing.Printing.PrinterSettings
 #End Region
@@ -109,8 +109,7 @@ Public Class frmGraphTsukibetsu
             .WindowState = FormWindowState.Maximized
             .Document = PrintDocument1
             ' These rows depend on the internal layout of PrintPreviewDialog: a child named
-            ' "toolStrip1" and this item order. If that control is not found, CType yields Nothing
-            ' and the next access throws.
+            ' "toolStrip1" and this item order.
             ' Mono's PrintPreviewDialog has no "toolStrip1": its ToolBar (Controls(0)) holds the same
             ' first nine buttons (印刷, ズーム, -, 1 to 6 pages, -); 3 to 8 are hidden as above.
             If .Controls("toolStrip1") Is Nothing Then
