@@ -255,6 +255,12 @@ Public Class frmEntryYosan
         arrKamoku = mfobjDataRowsToArrayList(mobj科目マスタ.Rows, "コード")
         dvYosan = mobj予算データ.GetNendoView(txtYY.Text, cboBumon.SelectedValue.ToString)
 
+        For picKamoku = 0 To gdv.Rows.Count - 1
+            For picMonth = 1 To gdv.Columns.Count - 1
+                gdv.Rows(picKamoku).Cells(picMonth).Value = ""
+            Next
+            gdvTotal.Rows(picKamoku).Cells(0).Value = ""
+        Next
         If dvYosan.Count <> 0 Then
             For lngRow = 0 To dvYosan.Count - 1
                 ' Accounts map to grid rows by their position in the account master, and months by
@@ -265,13 +271,6 @@ Public Class frmEntryYosan
                 If picKamoku <> -1 And picMonth <> -1 Then
                     gdv.Rows(picKamoku).Cells(picMonth + 1).Value = Format(CType(dvYosan(lngRow).Item("金額"), Integer), "#,##0")
                 End If
-            Next
-        Else
-            For picKamoku = 0 To gdv.Rows.Count - 1
-                For picMonth = 1 To gdv.Columns.Count - 1
-                    gdv.Rows(picKamoku).Cells(picMonth).Value = ""
-                Next
-                gdvTotal.Rows(picKamoku).Cells(0).Value = ""
             Next
         End If
 

@@ -51,6 +51,21 @@ Public Class FigureEntryTests
     End Sub
 
     <Fact>
+    Public Sub YosanShowsOnlyTheChosenDepartmentsFigures()
+        SaveMasters()
+        SaveKessan("03", "期首")
+        SaveYosan("2025", "2025/04", "01,00,1000", "02,00,800")
+        SaveYosan("2025", "2025/05", "01,00,2000")
+        Dim frm As frmEntryYosan = OpenYosan()
+        frm.cboBumon.SelectedIndex = 2
+        Application.DoEvents()
+        Assert.Equal({"800", "", "800"}, {frm.gdv(1, 0).Value, frm.gdv(2, 0).Value, frm.gdvTotal(0, 0).Value})
+        frm.cboBumon.SelectedIndex = 1
+        Application.DoEvents()
+        Assert.Equal({"1,000", "2,000", "3,000"}, {frm.gdv(1, 0).Value, frm.gdv(2, 0).Value, frm.gdvTotal(0, 0).Value})
+    End Sub
+
+    <Fact>
     Public Sub YosanNeedsTheMastersAndAClosingMonthFirst()
         Dim frm As frmMain = StartProgram()
         frm.目標予算登録ToolStripMenuItem.PerformClick()
