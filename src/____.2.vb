@@ -47,9 +47,9 @@ Public Class cls比較実績
         If objView.Count <> 0 Then
             For intK = 0 To objView.Count - 1
                 intKamokuNo = marrKamoku.IndexOf(objView.Item(intK)("科目コード").ToString())
-                ' Budget is assigned, so when several rows come back for one item only the last is
-                ' kept; actual amounts below are summed.
-                If intKamokuNo <> -1 Then mintKin(intKamokuNo, 0) = CInt(objView.Item(intK)("金額"))
+                ' Budget rows are summed like the actual amounts below: over the months of the
+                ' period, and over every department for 999.
+                If intKamokuNo <> -1 Then mintKin(intKamokuNo, 0) = mintKin(intKamokuNo, 0) + CInt(objView.Item(intK)("金額"))
             Next
         End If
 

@@ -32,7 +32,9 @@ Public Class ReportDataTests
         Assert.Equal(175.0, obj.MaxPlusY)
         Assert.Equal({"600"}, Amounts(obj.DataForGraph(0, "+")))
         Dim objTotal As New cls比較実績("01", "期累計", "2025", #4/1/2025#, #6/1/2025#)
-        Assert.Equal({500, 300, 100}, {objTotal(0), objTotal(1), objTotal(2)})
+        Assert.Equal({1000, 300, 100}, {objTotal(0), objTotal(1), objTotal(2)})
+        Dim objCompany As New cls比較実績("999", "当月", "2025", #4/1/2025#, #4/1/2025#)
+        Assert.Equal(800, objCompany(0))
         Assert.Equal(130.0, objTotal.MaxPlusY)
         Assert.Equal(20.0 / 3, objTotal.MaxMinusY, 6)
     End Sub
