@@ -107,6 +107,8 @@ Public Class DataGridViewEx
     Dim mblnIgnoreFlag As Boolean = False
 
     Protected Overrides Function ProcessDialogKey(ByVal keyData As System.Windows.Forms.Keys) As Boolean
+        ' With no current cell, for example in an empty grid, there is no cell to move from.
+        If Me.CurrentCell Is Nothing Then Return MyBase.ProcessDialogKey(keyData)
 
         ' The first matching case wins, so Tab without Shift must be tested before the Shift+Tab
         ' case. Any key not listed falls through to the base grid.
@@ -163,14 +165,15 @@ Public Class DataGridViewEx
             ProcessDataGridViewKey = False
             Exit Function
         End If
+        If Me.CurrentCell Is Nothing Then Return MyBase.ProcessDataGridViewKey(e)
 
         Select Case True
             Case (e.KeyCode And Keys.KeyCode) = System.Windows.Forms.Keys.Tab _
-                    And Not (e.KeyCode And Keys.Shift) = System.Windows.Forms.Keys.Shift
+                    And Not (e.KeyData And Keys.Shift) = System.Windows.Forms.Keys.Shift
                 msubMoveNextCell("TAB", Me.CurrentCell.RowIndex, Me.CurrentCell.ColumnIndex)
                 ProcessDataGridViewKey = False
-            Case (e.KeyCode And Keys.Tab) = System.Windows.Forms.Keys.Tab _
-                    And (e.KeyCode And Keys.Shift) = System.Windows.Forms.Keys.Shift
+            Case (e.KeyCode And Keys.KeyCode) = System.Windows.Forms.Keys.Tab _
+                    And (e.KeyData And Keys.Shift) = System.Windows.Forms.Keys.Shift
                 msubMoveNextCell("SHIFT+TAB", Me.CurrentCell.RowIndex, Me.CurrentCell.ColumnIndex)
                 ProcessDataGridViewKey = False
             Case ((e.KeyCode And Keys.KeyCode) = System.Windows.Forms.Keys.Return) _

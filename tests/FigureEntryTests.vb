@@ -129,9 +129,13 @@ Public Class FigureEntryTests
         Assert.Equal({New Point(2, 0), New Point(1, 1)}, {pressKey(Keys.Enter), pressKey(Keys.Enter)})
         Assert.Equal(New Point(2, 0), pressKey(Keys.Tab Or Keys.Shift))
         Assert.Equal(New Point(2, 0), pressKey(Keys.M Or Keys.Shift))
+        CallPrivate(gdv, "ProcessDataGridViewKey", New KeyEventArgs(Keys.Tab Or Keys.Shift))
+        Assert.Equal(gdv(1, 0), gdv.CurrentCell)
 
         frm.rdoTate.Checked = True
         gdv.CurrentCell = gdv(1, 2)
         Assert.Equal({New Point(1, 3), New Point(2, 0)}, {pressKey(Keys.Enter), pressKey(Keys.Enter)})
+        gdv.CurrentCell = Nothing
+        CallPrivate(gdv, "ProcessDialogKey", Keys.Tab)
     End Sub
 End Class
