@@ -94,18 +94,18 @@ Public Class frmEntryData
 
     Private Sub gdv_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles gdv.CellEndEdit
 
-        ' Non-numeric input is left as typed and does not update the totals.
+        ' Non-numeric input is left as typed. Totals are recomputed either way, and msubCalcTotal
+        ' skips a cleared or non-numeric cell.
         If Not gdv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Is Nothing Then
             Dim str変換後 As String = mfstrCutComma(gdv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
             If IsNumeric(str変換後) Then
-
-                '計算
-                Call msubCalcTotal(e.RowIndex, e.ColumnIndex)
-
                 gdv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = _
                     Format(Val(str変換後), "#,##0")
             End If
         End If
+
+        '計算
+        Call msubCalcTotal(e.RowIndex, e.ColumnIndex)
 
     End Sub
 

@@ -374,13 +374,13 @@ Public Class frmEntryYosan
         If Not gdv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Is Nothing Then
             strTmp = Me.mfstrCutComma(gdv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
             If IsNumeric(strTmp) Then
-                '期合計、翌期首～期末累計計算
-                Call msubCalcTotal(e.RowIndex, e.ColumnIndex)
-
                 gdv.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = Format(Val(strTmp), "#,##0")
 
             End If
         End If
+        ' A cleared or non-numeric cell changes the totals too: msubCalcTotal skips it.
+        '期合計、翌期首～期末累計計算
+        Call msubCalcTotal(e.RowIndex, e.ColumnIndex)
     End Sub
 
     Private Sub gdv_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles gdv.LostFocus
