@@ -9,7 +9,7 @@ Public Class frmMastBumon
     Private Const CM_col削除 As Integer = 2
 
     ''' <summary>
-    ''' Created once per form and reused for every delete check.
+    ''' Created once per form and reused for every delete check and the check on 登録.
     ''' </summary>
     Private mobj実績データ As New cls実績データ
     Private mobj予算データ As New cls予算データ
@@ -151,10 +151,10 @@ Public Class frmMastBumon
                 ' The default button is No, so pressing Enter does not delete.
                 If MessageBox.Show("削除してよろしいですか", "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) _
                         = Windows.Forms.DialogResult.Yes Then
-                    ' The row is removed and the list is saved at once, without running
+                    ' The row is removed, and the list is saved once the other rows pass
                     ' mfblnCheckData. The grid then holds one row fewer than twenty.
                     gdv.Rows.RemoveAt(i行Index)
-                    Call msubSaveData()
+                    If mfblnCheckData() Then Call msubSaveData()
                 End If
 
             End If
@@ -324,6 +324,20 @@ Public Class frmMastBumon
             End If
 
         Next i行Cnt
+
+        ' A department that actual or budget figures use must keep its code in the grid, so
+        ' changing or clearing it is refused like deleting it.
+        For Each odtr As DataRow In New cls部門マスタ().ReadXml().Rows
+            Dim str部門コード As String = odtr("コード").ToString()
+            Dim bln残存 As Boolean = False
+            For i行Cnt = 0 To gdv.Rows.Count - 1
+                If str部門コード = Convert.ToString(gdv.Rows(i行Cnt).Cells(CM_colコード).Value) Then bln残存 = True
+            Next i行Cnt
+            If Not bln残存 And (mobj実績データ.GetShiyouNengetsu(str部門コード, "").Count > 0 Or mobj予算データ.GetShiyouNenGetsu(str部門コード, "").Count > 0) Then
+                MessageBox.Show(str部門コード & ":" & odtr("部門名称").ToString() & " は使用されています。コードの変更・削除はできません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Return False
+            End If
+        Next
 
         Return True
 

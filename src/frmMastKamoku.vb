@@ -15,8 +15,8 @@ Public Class frmMastKamoku
     Const CM_col削除 As Integer = 3
 
     ''' <summary>
-    ''' Both objects are used only to refuse deleting a code that still appears in actual or budget
-    ''' figures.
+    ''' Both objects are used only to refuse deleting or changing a code that still appears in actual
+    ''' or budget figures.
     ''' </summary>
     Private mobj実績データ As New cls実績データ
     Private mobj予算データ As New cls予算データ
@@ -199,8 +199,8 @@ Public Class frmMastKamoku
                             gdv.Rows(行).Cells(CM_colコード).Value = ""
                             gdv.Rows(行).Cells(CM_col科目名).Value = ""
                             gdv.Rows(行).Cells(CM_col科目名).Style.BackColor = Color.White
-                            ' データの保存
-                            msubSaveData()
+                            ' データの保存: the other rows must pass the same checks as 登録
+                            If mfblnCheckData() Then msubSaveData()
                         End If
                     End If
             End Select
@@ -333,6 +333,19 @@ Public Class frmMastKamoku
             Else
                 ' 科目名をクリア
                 gdv.Rows(i).Cells(CM_col科目名).Value = ""
+            End If
+        Next
+        ' A code that actual or budget figures use must stay in the grid, so changing or clearing
+        ' it is refused like deleting it.
+        For Each row科目 As DataRow In New cls科目マスタ().ReadXml().Rows
+            コード = row科目.Item("コード").ToString()
+            Dim bln残存 As Boolean = False
+            For i = 0 To gdv.Rows.Count - 1
+                If コード = Convert.ToString(gdv.Rows(i).Cells(CM_colコード).Value) Then bln残存 = True
+            Next
+            If Not bln残存 And (mobj実績データ.GetShiyouNengetsu("", コード).Count > 0 Or mobj予算データ.GetShiyouNenGetsu("", コード).Count > 0) Then
+                MessageBox.Show(コード & ":" & row科目.Item("科目名称").ToString() & " は使用されています。コードの変更・削除はできません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Return False
             End If
         Next
         Return True

@@ -48,7 +48,7 @@ Public Class KamokuTests
     End Sub
 
     <Fact>
-    Public Sub DeleteRefusesSalesProfitAndUsedCodesAndRemovesAnUnusedOne()
+    Public Sub DeleteAndChangeRefuseSalesProfitUsedCodesAndInvalidRowsAndDeleteRemovesAnUnusedOne()
         SaveJisseki("2025/04", "01,10,300")
         Dim frm As frmMastKamoku = OpenKamoku()
         ClickCell(frm.gdv, 0, 3)
@@ -59,6 +59,15 @@ Public Class KamokuTests
         Assert.Equal("利益は削除できません。", Messages(2))
         Assert.StartsWith("10:材料費 は" & Environment.NewLine & "実績データ 2025年04月", Messages(3))
         Assert.Equal("削除してよろしいですか", Messages(4))
+        Assert.Equal({"00売上高", "10材料費", "20人件費", "99利益"}, Codes())
+
+        TypeCell(frm.gdv, 1, 0, "15")
+        frm.btnUpdate.PerformClick()
+        Assert.Equal("10:材料費 は使用されています。コードの変更・削除はできません。", Messages.Last())
+        TypeCell(frm.gdv, 1, 0, "10")
+        TypeCell(frm.gdv, 4, 0, "123")
+        ClickCell(frm.gdv, 2, 3)
+        Assert.Equal("コードは２桁の数字を入力してください。", Messages.Last())
         Assert.Equal({"00売上高", "10材料費", "20人件費", "99利益"}, Codes())
     End Sub
 End Class

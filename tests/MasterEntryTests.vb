@@ -39,7 +39,14 @@ Public Class MasterEntryTests
         Assert.Equal({"コードは２桁の数字を入力してください。", "部門名は必ず入力してください。", "部門名は５文字以内で入力してください。",
                       "コードが重複しています。", "01:東京 は" & Environment.NewLine & "実績データ 2025年04月 他" & Environment.NewLine & "で　使用されています。削除できません。"},
                      Messages.Skip(1).ToArray())
-        Assert.Equal(2, New cls部門マスタ().ReadXml().Rows.Count)
+        TypeCell(gdv, 2, 0, "")
+        TypeCell(gdv, 0, 0, "05")
+        frm.btnUpdate.PerformClick()
+        ClickCell(gdv, 1, 2)
+        Assert.Equal({"01:東京 は使用されています。コードの変更・削除はできません。", "削除してよろしいですか", "01:東京 は使用されています。コードの変更・削除はできません。"},
+                     Messages.Skip(6).ToArray())
+        Assert.Equal({"01東京", "02大阪"},
+                     New cls部門マスタ().ReadXml().Rows.Cast(Of DataRow)().Select(Function(r) r(0).ToString & r(1).ToString).ToArray())
     End Sub
 
     Private Function OpenKessan() As frmEntryKessan
