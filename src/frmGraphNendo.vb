@@ -111,8 +111,9 @@ Public Class frmGraphNendo
     End Sub
 
     Private Sub cboMM_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboMM.SelectedIndexChanged
-        ' Index 0 of the month list counts as no selection, and the period labels are cleared.
-        If cboMM.SelectedIndex = 0 Then
+        ' Index 0 of the month list counts as no selection, and so does -1 once the blank year
+        ' unbinds the list. The period labels are cleared.
+        If cboMM.SelectedIndex <= 0 Then
             lblFromTo.Text = ""
             lblNendo.Text = ""
             Exit Sub

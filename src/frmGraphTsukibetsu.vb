@@ -164,8 +164,9 @@ Public Class frmGraphTsukibetsu
         Dim gg As Graphics
         Dim ms As System.IO.MemoryStream
 
-        ' Index 0 is the blank month, so the picture is cleared instead of drawn.
-        If Me.cboMM.SelectedIndex = 0 Then
+        ' Index 0 is the blank month, and -1 an unbound list after the blank year, so the picture
+        ' is cleared instead of drawn.
+        If Me.cboMM.SelectedIndex <= 0 Then
             g.Clear(Color.White)
             btnPrint.Enabled = False
         Else
