@@ -284,7 +284,7 @@ Public Class frmGraphNendo
         g.DrawString(strNM, _
                      fnt, _
                      New SolidBrush(Color.Black), _
-                     System.Convert.ToInt32(e.MarginBounds.Left + CDbl(e.MarginBounds.Width) / 2 - sngX), _
+                     System.Convert.ToInt32(e.MarginBounds.Left + CDbl(e.MarginBounds.Width) / 2 - sngX / 2), _
                      e.MarginBounds.Top)
 
         Dim sngSampleWidth As Single
@@ -298,9 +298,9 @@ Public Class frmGraphNendo
         Dim intRectYMW As Integer = sngMaxRightW * 0.3
 
 
-        ' The height left under the department name is split evenly between the current-period row
-        ' and the prior-period row.
-        Dim sngRestH As Single = e.MarginBounds.Height - sngY
+        ' The height left after three gaps of sngY (two above the current-period row, one between
+        ' the rows) is split evenly between the current-period row and the prior-period row.
+        Dim sngRestH As Single = e.MarginBounds.Height - sngY * 3
         '残り高さ 
 
         Dim intRectH As Integer = sngRestH / 2

@@ -182,10 +182,12 @@ Public Class frmGraphTsukibetsu
             ms = New System.IO.MemoryStream()
             gBitmap.Save(ms, System.Drawing.Imaging.ImageFormat.Bmp)
             mbytBuffer = ms.ToArray()
+            gg.Dispose()
             gBitmap.Dispose()
             ms.Dispose()
             btnPrint.Enabled = True
         End If
+        g.Dispose()
     End Sub
     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
     ' メソッド  : btnClose_Click

@@ -34,6 +34,7 @@ Module modGraph
 
         ' One range was set, so only index 0 of the returned array is used.
         Dim rect2 As RectangleF = Regions(0).GetBounds(pGraphics)
+        Regions(0).Dispose()
 
         gfGetRectTextX = rect2.Width   ' 結果の出力
 
@@ -57,6 +58,7 @@ Module modGraph
         Regions = pGraphics.MeasureCharacterRanges(pstrString, pfnt, rect, pfmt)
 
         Dim rect2 As RectangleF = Regions(0).GetBounds(pGraphics)
+        Regions(0).Dispose()
 
         gfGetRectTextY = rect2.Height   ' 結果の出力
 
