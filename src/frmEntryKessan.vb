@@ -52,7 +52,7 @@ Public Class frmEntryKessan
         End If
 
         intMM = Val(txtMM.Text)
-        If intMM = 0 Or intMM > 12 Then
+        If intMM < 1 Or intMM > 12 Then
             MessageBox.Show("決算月に誤りがあります。", "エラー", MessageBoxButtons.OK, _
                             MessageBoxIcon.Exclamation)
             Exit Sub

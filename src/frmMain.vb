@@ -25,7 +25,8 @@ Public Class frmMain
         intMyProcessId = System.Diagnostics.Process.GetCurrentProcess.Id
 
         ' Every other process with this executable's name counts as an earlier copy. This copy
-        ' hides, brings that copy's main window forward and restored, then asks to exit.
+        ' hides, brings that copy's main window forward and restored, then asks to exit and
+        ' leaves Load.
         myPrc = System.Diagnostics.Process.GetProcessesByName(strProcessName)
         For Each myProcess In myPrc
             If intMyProcessId <> myProcess.Id Then
@@ -37,6 +38,8 @@ Public Class frmMain
                 SetForegroundWindow(hwnd_int)
                 SendMessage(hwnd_int, WM_SYSCOMMAND, SC_RESTORE, 0)
                 Application.Exit()
+                ' Exit only asks the message loop to stop; this copy does nothing more.
+                Exit Sub
             End If
         Next
         ' --- 他アプリケーションがクラスを実行中であれば、そのアプリケーションを直前の状態に戻す ---
@@ -115,11 +118,12 @@ Public Class frmMain
             ' 2010.03.11 決算月データが無ければ決算月登録画面へ遷移させる
             If objKessane.Rows.Count = 0 Then
                 MessageBox.Show("決算月が未設定です。予め決算月を登録してください。", "決算月入力要求", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
-                Dim objFrmKessan As New frmEntryKessan
-                objFrmKessan.StartPosition = FormStartPosition.CenterScreen
-                If objFrmKessan.ShowDialog <> System.Windows.Forms.DialogResult.OK Then
-                    Exit Sub
-                End If
+                Using objFrmKessan As New frmEntryKessan
+                    objFrmKessan.StartPosition = FormStartPosition.CenterScreen
+                    If objFrmKessan.ShowDialog <> System.Windows.Forms.DialogResult.OK Then
+                        Exit Sub
+                    End If
+                End Using
             End If
 
             Dim frm As New frmEntryYosan
@@ -210,11 +214,12 @@ Public Class frmMain
         ' registration dialog returns OK.
         If objKessan.Rows.Count = 0 Then
             MessageBox.Show("決算月が未設定です。予め決算月を登録してください。", "決算月入力要求", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
-            Dim objFrmKessan As New frmEntryKessan
-            objFrmKessan.StartPosition = FormStartPosition.CenterScreen
-            If objFrmKessan.ShowDialog <> System.Windows.Forms.DialogResult.OK Then
-                Exit Sub
-            End If
+            Using objFrmKessan As New frmEntryKessan
+                objFrmKessan.StartPosition = FormStartPosition.CenterScreen
+                If objFrmKessan.ShowDialog <> System.Windows.Forms.DialogResult.OK Then
+                    Exit Sub
+                End If
+            End Using
         End If
 
         Dim objFormGraphNendo As New frmGraphNendo
