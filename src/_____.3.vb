@@ -58,8 +58,10 @@ Public Class cls部門マスタ
                 strErrMsg = strErrMsg & "処理を中断します。" & System.Environment.NewLine & System.Environment.NewLine
                 strErrMsg = strErrMsg & objEx.Message
                 MessageBox.Show(strErrMsg, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                ' Application.Exit returns here, so the table is still returned to the caller.
+                ' Application.Exit only asks the message loop to stop, so End stops the program here,
+                ' before a caller goes on with an empty or partial table.
                 Application.Exit()
+                End
             End Try
         End If
 

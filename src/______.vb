@@ -83,9 +83,10 @@ Public Class cls決算月データ
                 strErrMsg = strErrMsg & "処理を中断します。" & System.Environment.NewLine & System.Environment.NewLine
                 strErrMsg = strErrMsg & objEx.Message
                 MessageBox.Show(strErrMsg, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                ' Application.Exit returns to this code, so the method still goes on to return the
-                ' table.
+                ' Application.Exit only asks the message loop to stop, so End stops the program here,
+                ' before a caller goes on with an empty or partial table.
                 Application.Exit()
+                End
             End Try
         End If
 

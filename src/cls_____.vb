@@ -114,7 +114,10 @@ Public Class cls予算データ
                                 "エラー", _
                                 MessageBoxButtons.OK, _
                                 MessageBoxIcon.Error)
+                ' Application.Exit only asks the message loop to stop, so End stops the program here,
+                ' before a caller goes on with an empty or partial table.
                 Application.Exit()
+                End
             End Try
         End If
         Return mobjTbl
