@@ -171,8 +171,7 @@ Public Class frmMastBumon
         '   戻り値　：なし
         '**********************************************************************************
 
-        Dim str入力値1 As String = gdv.Rows(e.RowIndex).Cells(0).EditedFormattedValue.ToString()
-        Dim str入力値2 As String = gdv.Rows(e.RowIndex).Cells(1).EditedFormattedValue.ToString()
+        Dim str入力値1 As String = gdv.Rows(e.RowIndex).Cells(CM_colコード).EditedFormattedValue.ToString()
         Dim int列Index As Integer = e.ColumnIndex
 
         Select Case int列Index

@@ -7,8 +7,7 @@ Public Class frmMastKamoku
     ' 変数宣言
     Const CM_colコード As Integer = 0
     ''' <summary>
-    ''' These indices must match the order in which msubDispData adds the columns, which also uses
-    ''' the literals 2 and 3 for the header text.
+    ''' These indices must match the order in which msubDispData adds the columns.
     ''' </summary>
     Const CM_col科目名 As Integer = 1
     Const CM_col表示色 As Integer = 2
@@ -41,10 +40,10 @@ Public Class frmMastKamoku
         gdv.Columns.Add("科目名", "科目名")
         Dim obj色設定 As New DataGridViewButtonColumn
         gdv.Columns.Add(obj色設定)
-        gdv.Columns(2).HeaderText = "色設定"
+        gdv.Columns(CM_col表示色).HeaderText = "色設定"
         Dim obj削除 As New DataGridViewButtonColumn
         gdv.Columns.Add(obj削除)
-        gdv.Columns(3).HeaderText = "削除"
+        gdv.Columns(CM_col削除).HeaderText = "削除"
         For Each clmData In gdv.Columns
             clmData.SortMode = DataGridViewColumnSortMode.NotSortable
         Next
