@@ -162,10 +162,6 @@ Public Class cls年度別実績
             objDT.Columns.Add("表示色")
             objDT.Columns.Add("金額")
             Dim objRow As DataRow
-            Dim intI As Integer
-            If intIndex = 3 And pstrPlusMinus = "-" Then
-                intI = 0
-            End If
             ' For "+", every row from 1 with a positive amount is included. For "-", the last row
             ' is skipped and amounts are negated so the table holds positive values. Columns have
             ' no type, so both store strings. Any other pstrPlusMinus gives an empty table.

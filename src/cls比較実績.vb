@@ -169,10 +169,6 @@ Public Class cls比較実績
             objDT.Columns.Add("表示色")
             objDT.Columns.Add("金額")
             Dim objRow As DataRow
-            Dim intI As Integer
-            If intIndex = 3 And pstrPlusMinus = "-" Then
-                intI = 0
-            End If
             ' "+" takes positive rows from 1 to the last. "-" skips the last row and negates the
             ' amounts. Both columns hold strings.
             For intJ As Integer = 1 To marrKamoku.Count - 1

@@ -11,8 +11,6 @@ Public Class cls決算月データ
 
     Private mobjTbl As DataTable
 
-    Private m_str決算月 As String = Nothing
-
     ''' <returns>決算年度を戻す。</returns>
 
     Public Function GetNando(ByVal pdteYYMMDD As Date) As String
@@ -23,8 +21,6 @@ Public Class cls決算月データ
         End If
         Dim intY As Integer = pdteYYMMDD.Year
         Dim intMonth As Integer = pdteYYMMDD.Month
-        Dim intYearZen As Integer
-        intYearZen = intY
         ' Example with 決算月 3: May 2014 is past the closing month and gives 2015, while February
         ' 2014 gives 2014. This names the year by the year it ends in.
         If intMonth > CInt(mobjTbl.Rows(0).Item("決算月").ToString) Then

@@ -3,8 +3,6 @@ Public Class frmEntryData
     Private mobj部門マスタ As New cls部門マスタ
     Private mobj科目マスタ As New cls科目マスタ
     Private mobj実績データ As New cls実績データ
-    Private mintCol As Integer = -1
-    Private mintRow As Integer = -1
 
     Private Sub frmEntryData_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
@@ -40,7 +38,6 @@ Public Class frmEntryData
         End With
 
         For i As Integer = 0 To dtb部門マスタ.Rows.Count - 1
-            Dim strCode As String = dtb部門マスタ.Rows(i).Item("コード").ToString
             Dim strMeisho As String = dtb部門マスタ.Rows(i).Item("部門名称").ToString
             gdv.Columns.Add(strMeisho, strMeisho)
             gdv.Columns(i + 1).Width = 100
@@ -166,9 +163,6 @@ Public Class frmEntryData
         ' The grid uses EditProgrammatically, so typing does not edit a cell until BeginEdit is
         ' called on entry.
         gdv.BeginEdit(False)
-
-        mintCol = e.ColumnIndex
-        mintRow = e.RowIndex
 
     End Sub
 

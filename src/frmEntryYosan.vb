@@ -8,9 +8,6 @@ Public Class frmEntryYosan
     Private mobj科目マスタ As New cls科目マスタ
     Private mobj予算データ As New cls予算データ
 
-    Private mintCol As Integer = -1
-    Private mintRow As Integer = -1
-
     Private mintKessamtsuki As Integer      '決算月
 
     Private marrYYMM As ArrayList
@@ -246,7 +243,6 @@ Public Class frmEntryYosan
 
     Private Sub msubDispData()
         Dim arrKamoku As ArrayList
-        Dim arrMonth As ArrayList
         Dim dvYosan As DataView
         Dim picMonth As Integer
         Dim picKamoku As Integer
@@ -359,8 +355,6 @@ Public Class frmEntryYosan
         ' The grid edits only programmatically, so each entered cell is put into edit mode for
         ' direct typing.
         gdv.BeginEdit(False)
-        mintCol = e.ColumnIndex
-        mintRow = e.RowIndex
     End Sub
 
     Private Sub gdv_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles gdv.EnabledChanged

@@ -57,7 +57,6 @@ Public Class frmGraphTsukibetsu
     Private Sub frmGraphTsukibetsu_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim intMinHeight As Integer = 700
         Dim intFormHeader As Integer
-        Dim prtDLG As PrintDialog
 
 
         'フォーム高さが 700 より大きい場合は、700を最低限の高さとする
@@ -93,8 +92,7 @@ Public Class frmGraphTsukibetsu
         mobj部門マスタ.ReadXml()
 
         '印刷ダイアログの設定
-        prtDLG = Me.PrintDialog1
-        With prtDLG
+        With Me.PrintDialog1
             .AllowPrintToFile = False
             .AllowSelection = False
             .AllowSomePages = False
@@ -102,7 +100,6 @@ Public Class frmGraphTsukibetsu
             .ShowHelp = False
             .ShowNetwork = True
         End With
-        prtDLG = Nothing
 
         'プレビューダイアログの設定
         With Me.PrintPreviewDialog1

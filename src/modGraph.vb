@@ -28,7 +28,7 @@ Module modGraph
         pfmt.SetMeasurableCharacterRanges(range)   ' この行がキモ
 
         ' MeasureCharacterRanges で領域を取得し GetBounds で文字列が占める矩形を知る
-        Dim Regions(2) As Region
+        Dim Regions() As Region
         Regions = pGraphics.MeasureCharacterRanges(pstrString, pfnt, rect, pfmt)
 
 
@@ -54,7 +54,7 @@ Module modGraph
         pfmt.SetMeasurableCharacterRanges(range)   ' この行がキモ
 
         ' MeasureCharacterRanges で領域を取得し GetBounds で文字列が占める矩形を知る
-        Dim Regions(2) As Region
+        Dim Regions() As Region
         Regions = pGraphics.MeasureCharacterRanges(pstrString, pfnt, rect, pfmt)
 
         Dim rect2 As RectangleF = Regions(0).GetBounds(pGraphics)
