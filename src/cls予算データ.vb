@@ -22,7 +22,7 @@ Public Class cls予算データ
         Me.ReadXml()
     End Sub
 
-    Public Function GetShiyouNenGetsu(ByVal pstrBumonCd As String, ByVal pstrKamokuCd As String) As ArrayList
+    Public Function GetShiyouNengetsu(ByVal pstrBumonCd As String, ByVal pstrKamokuCd As String) As ArrayList
         '指定された部門科目で実績のある年月を返します。
         Dim vw As DataView = New DataView(mobjTbl)
         Dim strFilter As String = "金額 <> 0"

@@ -13,7 +13,7 @@ Public Class cls決算月データ
 
     ''' <returns>決算年度を戻す。</returns>
 
-    Public Function GetNando(ByVal pdteYYMMDD As Date) As String
+    Public Function GetNendo(ByVal pdteYYMMDD As Date) As String
         ' The constructor does not load the file, so it is read here on first use. If the file is
         ' missing, the table stays empty and Rows(0) throws.
         If mobjTbl.Rows.Count = 0 Then
@@ -32,7 +32,7 @@ Public Class cls決算月データ
             CInt(mobjTbl.Rows(0).Item("決算月").ToString) <> 12 Then
             intY = intY - 1
         End If
-        GetNando = intY.ToString
+        GetNendo = intY.ToString
     End Function
 
     Public Sub New()

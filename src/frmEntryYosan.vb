@@ -8,7 +8,7 @@ Public Class frmEntryYosan
     Private mobj科目マスタ As New cls科目マスタ
     Private mobj予算データ As New cls予算データ
 
-    Private mintKessamtsuki As Integer      '決算月
+    Private mintKessantsuki As Integer      '決算月
 
     Private marrYYMM As ArrayList
 
@@ -31,8 +31,8 @@ Public Class frmEntryYosan
 
         daSettei.ReadXml()
         ' Expects the settings to have at least one row; with none, Rows(0) throws.
-        mintKessamtsuki = CType(daSettei.Rows(0).Item("決算月"), Integer)
-        intCnt = mintKessamtsuki
+        mintKessantsuki = CType(daSettei.Rows(0).Item("決算月"), Integer)
+        intCnt = mintKessantsuki
         ' Fills the headers backwards from the closing month so it lands in the last column.
         ' Example: closing month 3 gives 4月 through 3月, and 12 gives 1月 through 12月.
         For lngRow = 11 To 0 Step -1
@@ -160,7 +160,7 @@ Public Class frmEntryYosan
         Else
             Dim strMonth(11) As String                  '列見出し文字格納用
             Dim intCnt As Integer
-            intCnt = mintKessamtsuki
+            intCnt = mintKessantsuki
             For lngRow = 11 To 0 Step -1
                 strMonth(lngRow) = intCnt.ToString & "月"
                 intCnt = intCnt - 1

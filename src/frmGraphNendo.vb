@@ -305,25 +305,25 @@ Public Class frmGraphNendo
 
         Dim intRectH As Integer = sngRestH / 2
         Dim rectLeftT As Drawing.Rectangle
-        Dim rectRigntT As Drawing.Rectangle
+        Dim rectRightT As Drawing.Rectangle
         Dim rectLeftK As Drawing.Rectangle
-        Dim rectRigntK As Drawing.Rectangle
+        Dim rectRightK As Drawing.Rectangle
 
         rectLeftT = New System.Drawing.Rectangle(e.MarginBounds.Left, e.MarginBounds.Top + sngY * 2, intRectYPW, intRectH)
         rectLeftK = New System.Drawing.Rectangle(e.MarginBounds.Left, e.MarginBounds.Top + sngY * 2 + intRectH + sngY, intRectYPW, intRectH)
         ' The right-hand charts start one sngY gap to the right of the left-hand charts.
-        rectRigntT = New System.Drawing.Rectangle(e.MarginBounds.Left + sngY + intRectYPW, e.MarginBounds.Top + sngY * 2, intRectYMW, intRectH)
-        rectRigntK = New System.Drawing.Rectangle(e.MarginBounds.Left + sngY + intRectYPW, e.MarginBounds.Top + sngY * 2 + intRectH + sngY, intRectYMW, intRectH)
+        rectRightT = New System.Drawing.Rectangle(e.MarginBounds.Left + sngY + intRectYPW, e.MarginBounds.Top + sngY * 2, intRectYMW, intRectH)
+        rectRightK = New System.Drawing.Rectangle(e.MarginBounds.Left + sngY + intRectYPW, e.MarginBounds.Top + sngY * 2 + intRectH + sngY, intRectYMW, intRectH)
 
         g.DrawRectangle(New Pen(Color.Black, 0.2F), rectLeftT)
         g.DrawRectangle(New Pen(Color.Black, 0.2F), rectLeftK)
-        g.DrawRectangle(New Pen(Color.Black, 0.2F), rectRigntT)
-        g.DrawRectangle(New Pen(Color.Black, 0.2F), rectRigntK)
+        g.DrawRectangle(New Pen(Color.Black, 0.2F), rectRightT)
+        g.DrawRectangle(New Pen(Color.Black, 0.2F), rectRightK)
 
         msubMakeGraphKakutuki(g, rectLeftT, "今期", strCD)
         msubMakeGraphKakutuki(g, rectLeftK, "前期", strCD)
-        msubMakeGraphZennenHikaku(g, rectRigntT, "当月", strCD)
-        msubMakeGraphZennenHikaku(g, rectRigntK, "期累計", strCD)
+        msubMakeGraphZennenHikaku(g, rectRightT, "当月", strCD)
+        msubMakeGraphZennenHikaku(g, rectRightK, "期累計", strCD)
 
         ' Trial output gets a large red watermark across the middle of every page.
         If Not gclsLicense.LicenseIsValid Then

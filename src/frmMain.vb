@@ -112,11 +112,11 @@ Public Class frmMain
         Dim strMsg As String = ""
 
         If (mfblnCheckMaster(intBumonCount, intKamokuCount, strMsg)) Then
-            Dim objKessane As New cls決算月データ
-            objKessane.ReadXml()
+            Dim objKessan As New cls決算月データ
+            objKessan.ReadXml()
 
             ' 2010.03.11 決算月データが無ければ決算月登録画面へ遷移させる
-            If objKessane.Rows.Count = 0 Then
+            If objKessan.Rows.Count = 0 Then
                 MessageBox.Show("決算月が未設定です。予め決算月を登録してください。", "決算月入力要求", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information)
                 Using objFrmKessan As New frmEntryKessan
                     objFrmKessan.StartPosition = FormStartPosition.CenterScreen

@@ -130,7 +130,7 @@ Public Class frmMastBumon
                     End If
 
                     '部門が予算データで使われてるか調べる
-                    oblsArray = mobj予算データ.GetShiyouNenGetsu(str部門コード, "")
+                    oblsArray = mobj予算データ.GetShiyouNengetsu(str部門コード, "")
                     If oblsArray.Count > 0 Then
                         Dim stdate予算 As String() = Split(oblsArray.Item(0).ToString(), "/")
                         str削除不可 = str削除不可 & "予算データ " & stdate予算(0) & "年" & stdate予算(1) & "月"
@@ -306,10 +306,10 @@ Public Class frmMastBumon
                     Dim i行Cnt2 As Integer
                     For i行Cnt2 = 0 To i行Cnt - 1
                         If Not (gdv.Rows(i行Cnt2).Cells(CM_colコード).Value Is Nothing) Then
-                            Dim srt部門コード2 As String = ""
-                            srt部門コード2 = gdv.Rows(i行Cnt2).Cells(CM_colコード).Value.ToString()
+                            Dim str部門コード2 As String = ""
+                            str部門コード2 = gdv.Rows(i行Cnt2).Cells(CM_colコード).Value.ToString()
 
-                            If str部門コード = srt部門コード2 Then
+                            If str部門コード = str部門コード2 Then
                                 MessageBox.Show("コードが重複しています。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 gdv.CurrentCell = gdv.Rows(i行Cnt).Cells(CM_colコード)
                                 Return False
@@ -332,7 +332,7 @@ Public Class frmMastBumon
             For i行Cnt = 0 To gdv.Rows.Count - 1
                 If str部門コード = Convert.ToString(gdv.Rows(i行Cnt).Cells(CM_colコード).Value) Then bln残存 = True
             Next i行Cnt
-            If Not bln残存 And (mobj実績データ.GetShiyouNengetsu(str部門コード, "").Count > 0 Or mobj予算データ.GetShiyouNenGetsu(str部門コード, "").Count > 0) Then
+            If Not bln残存 And (mobj実績データ.GetShiyouNengetsu(str部門コード, "").Count > 0 Or mobj予算データ.GetShiyouNengetsu(str部門コード, "").Count > 0) Then
                 MessageBox.Show(str部門コード & ":" & odtr("部門名称").ToString() & " は使用されています。コードの変更・削除はできません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If

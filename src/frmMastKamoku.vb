@@ -175,7 +175,7 @@ Public Class frmMastKamoku
                                 データ = データ & Environment.NewLine
                             End If
                             '予算データ 
-                            ary使用年月 = mobj予算データ.GetShiyouNenGetsu("", コード)
+                            ary使用年月 = mobj予算データ.GetShiyouNengetsu("", コード)
                             If ary使用年月.Count > 0 Then
                                 Dim 年月 As String() = Split(ary使用年月(0).ToString, "/")
                                 データ = データ & "予算データ " & 年月(0) & "年" & 年月(1) & "月"
@@ -342,7 +342,7 @@ Public Class frmMastKamoku
             For i = 0 To gdv.Rows.Count - 1
                 If コード = Convert.ToString(gdv.Rows(i).Cells(CM_colコード).Value) Then bln残存 = True
             Next
-            If Not bln残存 And (mobj実績データ.GetShiyouNengetsu("", コード).Count > 0 Or mobj予算データ.GetShiyouNenGetsu("", コード).Count > 0) Then
+            If Not bln残存 And (mobj実績データ.GetShiyouNengetsu("", コード).Count > 0 Or mobj予算データ.GetShiyouNengetsu("", コード).Count > 0) Then
                 MessageBox.Show(コード & ":" & row科目.Item("科目名称").ToString() & " は使用されています。コードの変更・削除はできません。", "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Return False
             End If
