@@ -438,7 +438,7 @@ Public Class frmGraphTsukibetsu
     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
     Private Sub msubDrawData(ByVal pGraphics As Graphics, ByVal pcls月別実績 As cls月別実績)
         Dim strBumonCD As String
-        Dim sin As Integer
+        Dim sumNext As Integer
         Dim sum As Integer = 0    ' 累計額（そのゾーンの各科目の合計額）
         Dim sums As Integer       ' 累計額（各科目の合計額）
         Dim sumt As Integer       ' 累計額（各科目＋前科目の合計額）
@@ -452,23 +452,23 @@ Public Class frmGraphTsukibetsu
         Dim clrFill As Color
         Dim ix As Integer
         Dim i As Integer
-        Dim bmp As Integer
+        Dim intUriage As Integer
 
         '当月売上高の名前は"999"としており、対象月の売上高累計額を取得
         intNb = pcls月別実績("999")
 
         For ix = 0 To mobj部門マスタ.Rows.Count - 1                          ' 部門名ループ
             strBumonCD = mobj部門マスタ.Rows(ix).Item("コード").ToString  'コード『999』は際セット済
-            bmp = pcls月別実績(strBumonCD)
+            intUriage = pcls月別実績(strBumonCD)
             ' Divisions with zero or negative sales are skipped and take no width. sum advances
             ' only inside this block, so the remaining bars close up with no gap.
-            If bmp > 0 Then                                     ' 部門名のコードに"0"が格納されていた場合、表示不要として取り除く
+            If intUriage > 0 Then                               ' 部門名のコードに"0"が格納されていた場合、表示不要として取り除く
                 ' 累計額算出（月別バンド幅（数値）算出）
-                sin = sum + bmp
-                ' Width comes from the difference of the two mapped edges, not from bmp alone.
+                sumNext = sum + intUriage
+                ' Width comes from the difference of the two mapped edges, not from intUriage alone.
                 ' Adjacent bars therefore share an edge even after rounding. With a total of 1000
                 ' and divisions of 600 and 400, the bars span 0-60% and 60-100%.
-                intW = mfintGetX(sin * 100 / intNb) - mfintGetX(sum * 100 / intNb)
+                intW = mfintGetX(sumNext * 100 / intNb) - mfintGetX(sum * 100 / intNb)
                 ' ------------------------------------------------
                 '                   プラス項目表示 処理
                 ' ------------------------------------------------
@@ -482,8 +482,8 @@ Public Class frmGraphTsukibetsu
                         sumt = sums + CInt(tblPM.Rows(i).Item("金額"))
                         ' Segments stack upward from 0% as shares of this division's own sales.
                         ' Costs of 300 and 200 against sales of 600 fill 0-50% and 50-83.3%.
-                        intH = mfintGetY(sums * 100 / bmp) - mfintGetY(sumt * 100 / bmp)
-                        rect = New Rectangle(mfintGetX(sum * 100 / intNb), mfintGetY(sumt * 100 / bmp), intW, intH)
+                        intH = mfintGetY(sums * 100 / intUriage) - mfintGetY(sumt * 100 / intUriage)
+                        rect = New Rectangle(mfintGetX(sum * 100 / intNb), mfintGetY(sumt * 100 / intUriage), intW, intH)
                         clrFill = Color.FromArgb(tblPM.Rows(i).Item("表示色"))
                         pGraphics.FillRectangle(New SolidBrush(clrFill), rect)
                         pGraphics.DrawRectangle(New Pen(Color.Black, 1), rect)
@@ -491,7 +491,7 @@ Public Class frmGraphTsukibetsu
                     Next
                     ' The division name sits just above the top of its plus stack, centred on the
                     ' bar.
-                    msubDrawBumonmei(pGraphics, mobj部門マスタ.Rows(ix).Item("部門名称").ToString, intW, mfintGetX(sum * 100 / intNb), mfintGetY(sums * 100 / bmp))
+                    msubDrawBumonmei(pGraphics, mobj部門マスタ.Rows(ix).Item("部門名称").ToString, intW, mfintGetX(sum * 100 / intNb), mfintGetY(sums * 100 / intUriage))
                 End If
                 ' ------------------------------------------------
                 '                   マイナス項目表示 処理
@@ -504,8 +504,8 @@ Public Class frmGraphTsukibetsu
                     sume = 0      ' topがプラス項目の高さ( mfintGetY(0) )と等しくなるよう初期化（この処理にてマイナス項目のアウトライン描画位置算出）
                     For i = 0 To tbl.Rows.Count - 1
                         sumt = sume + CInt(tbl.Rows(i).Item("金額"))
-                        intH = mfintGetY(sume * 100 / bmp) - mfintGetY(sumt * 100 / bmp)
-                        rect = New Rectangle(mfintGetX(sum * 100 / intNb), mfintGetY(sume * 100 / bmp), intW, intH)
+                        intH = mfintGetY(sume * 100 / intUriage) - mfintGetY(sumt * 100 / intUriage)
+                        rect = New Rectangle(mfintGetX(sum * 100 / intNb), mfintGetY(sume * 100 / intUriage), intW, intH)
                         clrFill = Color.FromArgb(tbl.Rows(i).Item("表示色"))
                         pGraphics.FillRectangle(New SolidBrush(clrFill), rect)
                         pGraphics.DrawRectangle(New Pen(Color.Black, 1), rect)
@@ -514,7 +514,7 @@ Public Class frmGraphTsukibetsu
                 End If
                 ' Only here does the next bar's left edge move on, which is why skipped divisions
                 ' leave no space.
-                sum = sin
+                sum = sumNext
             End If
         Next
 
