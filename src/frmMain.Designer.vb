@@ -29,10 +29,10 @@ Partial Class frmMain
         Me.マスタ登録ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.部門マスタ登録ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.科目マスタ登録ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.実績登録ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.予実績登録ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.決算期間登録ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.目標予算登録ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.実績登録ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem
+        Me.実績登録ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.グラフ作成ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.月別収益性分析ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.部門別収益性分析ToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
@@ -45,7 +45,7 @@ Partial Class frmMain
         '
         'MenuStrip
         '
-        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.マスタ登録ToolStripMenuItem, Me.実績登録ToolStripMenuItem, Me.グラフ作成ToolStripMenuItem})
+        Me.MenuStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.マスタ登録ToolStripMenuItem, Me.予実績登録ToolStripMenuItem, Me.グラフ作成ToolStripMenuItem})
         Me.MenuStrip.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip.Name = "MenuStrip"
         Me.MenuStrip.Size = New System.Drawing.Size(749, 24)
@@ -85,12 +85,12 @@ Partial Class frmMain
         Me.科目マスタ登録ToolStripMenuItem.Size = New System.Drawing.Size(144, 22)
         Me.科目マスタ登録ToolStripMenuItem.Text = "科目マスタ登録"
         '
-        '実績登録ToolStripMenuItem
+        '予実績登録ToolStripMenuItem
         '
-        Me.実績登録ToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.決算期間登録ToolStripMenuItem, Me.目標予算登録ToolStripMenuItem, Me.実績登録ToolStripMenuItem1})
-        Me.実績登録ToolStripMenuItem.Name = "実績登録ToolStripMenuItem"
-        Me.実績登録ToolStripMenuItem.Size = New System.Drawing.Size(77, 20)
-        Me.実績登録ToolStripMenuItem.Text = "予実績登録"
+        Me.予実績登録ToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.決算期間登録ToolStripMenuItem, Me.目標予算登録ToolStripMenuItem, Me.実績登録ToolStripMenuItem})
+        Me.予実績登録ToolStripMenuItem.Name = "予実績登録ToolStripMenuItem"
+        Me.予実績登録ToolStripMenuItem.Size = New System.Drawing.Size(77, 20)
+        Me.予実績登録ToolStripMenuItem.Text = "予実績登録"
         '
         '決算期間登録ToolStripMenuItem
         '
@@ -104,11 +104,11 @@ Partial Class frmMain
         Me.目標予算登録ToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
         Me.目標予算登録ToolStripMenuItem.Text = "目標予算登録"
         '
-        '実績登録ToolStripMenuItem1
+        '実績登録ToolStripMenuItem
         '
-        Me.実績登録ToolStripMenuItem1.Name = "実績登録ToolStripMenuItem1"
-        Me.実績登録ToolStripMenuItem1.Size = New System.Drawing.Size(152, 22)
-        Me.実績登録ToolStripMenuItem1.Text = "実績登録"
+        Me.実績登録ToolStripMenuItem.Name = "実績登録ToolStripMenuItem"
+        Me.実績登録ToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.実績登録ToolStripMenuItem.Text = "実績登録"
         '
         'グラフ作成ToolStripMenuItem
         '
@@ -172,9 +172,9 @@ Partial Class frmMain
     Friend WithEvents マスタ登録ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 部門マスタ登録ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 科目マスタ登録ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents 実績登録ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 予実績登録ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 目標予算登録ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents 実績登録ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 実績登録ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents グラフ作成ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 月別収益性分析ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents 部門別収益性分析ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -79,13 +79,13 @@ Public Class frmMain
         msubShowChildWindow(frm)
     End Sub
 
-    Private Sub 決算期間登録ToolStripMenuItem_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 決算期間登録ToolStripMenuItem.Click
+    Private Sub 決算期間登録ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 決算期間登録ToolStripMenuItem.Click
         Dim frm As New frmEntryKessan
         msubShowChildWindow(frm)
     End Sub
 
 
-    Private Sub 実績登録ToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 実績登録ToolStripMenuItem1.Click
+    Private Sub 実績登録ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 実績登録ToolStripMenuItem.Click
         Dim intBumonCount As Integer, intKamokuCount As Integer
         Dim strMsg As String = "", frm As frmEntryData
 

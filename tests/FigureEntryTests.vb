@@ -85,7 +85,7 @@ Public Class FigureEntryTests
 
     Private Function OpenJisseki() As frmEntryData
         Dim frm As frmMain = StartProgram()
-        Dim frmData As frmEntryData = OpenChild(Of frmEntryData)(frm, frm.実績登録ToolStripMenuItem1)
+        Dim frmData As frmEntryData = OpenChild(Of frmEntryData)(frm, frm.実績登録ToolStripMenuItem)
         frmData.txtYY.Text = "2025"
         frmData.txtMM.Text = "4"
         LeaveBox(frmData.txtMM)
