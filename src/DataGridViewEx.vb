@@ -1,6 +1,3 @@
-Imports System.ComponentModel
-Imports System.Security.Permissions
-
 Public Class DataGridViewEx
     Inherits DataGridView
 

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Windows.Forms
 Public Class frmEntryYosan
 
     Private mobj部門マスタ As New cls部門マスタ

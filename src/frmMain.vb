@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Public Class frmMain
     ' --- 他アプリケーションがクラスを実行中であれば、そのアプリケーションを直前の状態に戻す ---
     Const WM_SYSCOMMAND As Integer = &H112

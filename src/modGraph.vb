@@ -1,9 +1,6 @@
 Option Strict On
 Option Explicit On 
 
-Imports System.Drawing
-Imports System
-
 ''' <summary>
 ''' These functions return the width or height of the area the string actually occupies, not the
 ''' padded MeasureString result.
