@@ -284,7 +284,7 @@ Public Class frmGraphNendo
         g.DrawString(strNM, _
                      fnt, _
                      New SolidBrush(Color.Black), _
-                     System.Convert.ToInt32(e.MarginBounds.Left + CDbl(e.MarginBounds.Width) / 2 - sngX / 2), _
+                     CInt(e.MarginBounds.Left + e.MarginBounds.Width / 2 - sngX / 2), _
                      e.MarginBounds.Top)
 
         Dim sngSampleWidth As Single
