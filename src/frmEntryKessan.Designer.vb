@@ -24,7 +24,7 @@ Partial Class frmEntryKessan
     Private Sub InitializeComponent()
         Me.btnUpdate = New System.Windows.Forms.Button
         Me.btnClose = New System.Windows.Forms.Button
-        Me.lblNendo = New System.Windows.Forms.Label
+        Me.lblKessantsuki = New System.Windows.Forms.Label
         Me.txtMM = New System.Windows.Forms.TextBox
         Me.Label1 = New System.Windows.Forms.Label
         Me.rdoKishu = New System.Windows.Forms.RadioButton
@@ -51,15 +51,15 @@ Partial Class frmEntryKessan
         Me.btnClose.Text = "閉じる"
         Me.btnClose.UseVisualStyleBackColor = True
         '
-        'lblNendo
+        'lblKessantsuki
         '
-        Me.lblNendo.AutoSize = True
-        Me.lblNendo.Font = New System.Drawing.Font("MS UI Gothic", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.lblNendo.Location = New System.Drawing.Point(36, 20)
-        Me.lblNendo.Name = "lblNendo"
-        Me.lblNendo.Size = New System.Drawing.Size(49, 13)
-        Me.lblNendo.TabIndex = 21
-        Me.lblNendo.Text = "決算月"
+        Me.lblKessantsuki.AutoSize = True
+        Me.lblKessantsuki.Font = New System.Drawing.Font("MS UI Gothic", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+        Me.lblKessantsuki.Location = New System.Drawing.Point(36, 20)
+        Me.lblKessantsuki.Name = "lblKessantsuki"
+        Me.lblKessantsuki.Size = New System.Drawing.Size(49, 13)
+        Me.lblKessantsuki.TabIndex = 21
+        Me.lblKessantsuki.Text = "決算月"
         '
         'txtMM
         '
@@ -111,7 +111,7 @@ Partial Class frmEntryKessan
         Me.Controls.Add(Me.rdoKimatsu)
         Me.Controls.Add(Me.rdoKishu)
         Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.lblNendo)
+        Me.Controls.Add(Me.lblKessantsuki)
         Me.Controls.Add(Me.txtMM)
         Me.Controls.Add(Me.btnUpdate)
         Me.Controls.Add(Me.btnClose)
@@ -127,7 +127,7 @@ Partial Class frmEntryKessan
     End Sub
     Friend WithEvents btnUpdate As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button
-    Friend WithEvents lblNendo As System.Windows.Forms.Label
+    Friend WithEvents lblKessantsuki As System.Windows.Forms.Label
     Friend WithEvents txtMM As System.Windows.Forms.TextBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents rdoKishu As System.Windows.Forms.RadioButton
