@@ -222,7 +222,7 @@ Public Class frmGraphTsukibetsu
 
 #End Region
 
-#Region " クラスメソッド(privete) "
+#Region " クラスメソッド(private) "
 
     '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
     ' メソッド  : msubMakeGraph
